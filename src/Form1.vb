@@ -54,6 +54,7 @@ Public Class Form1
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         ' Set before sending so the first reply byte is not dropped.
+        idx = 0
         Rx = True
         SerialPort1.Write("S")
 
