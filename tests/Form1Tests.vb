@@ -6,13 +6,13 @@ Public Class Form1Tests
         SerialEvents.Start()
     End Sub
 
-    ''' <summary>In a new working folder, puts a device with a random image of the given size on COM19.</summary>
-    Private Shared Function StartDevice(ByVal imageSize As Integer, ByRef image As Byte()) As Device
+    ''' <summary>In a new working folder, writes image.bin with random bytes of the given size and returns them.</summary>
+    Private Shared Function WriteImage(ByVal imageSize As Integer) As Byte()
         Directory.SetCurrentDirectory(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName)
-        ReDim image(imageSize - 1)
+        Dim image(imageSize - 1) As Byte
         Call New Random().NextBytes(image)
         File.WriteAllBytes("image.bin", image)
-        Return New Device("image.bin")
+        Return image
     End Function
 
     ''' <summary>Pumps messages until Label1 reads the status or the seconds have passed.</summary>
@@ -27,8 +27,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub StartShowsPortOpen()
-        Dim image As Byte() = Nothing
-        Using device As Device = StartDevice(5000, image), form As New Form1()
+        WriteImage(5000)
+        Using device As New Device("image.bin"), form As New Form1()
             form.Show()
             Assert.Equal("Port Open", form.Controls("Label1").Text)
         End Using
@@ -36,8 +36,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub EachReadDataAppendsTheNextBlock()
-        Dim image As Byte() = Nothing
-        Using device As Device = StartDevice(5000, image), form As New Form1()
+        Dim image As Byte() = WriteImage(5000)
+        Using device As New Device("image.bin"), form As New Form1()
             form.Show()
             For Each blocks As Integer In {1, 2}
                 CType(form.Controls("Button2"), Button).PerformClick()
@@ -49,8 +49,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ReadDataWaitsForAWholeBlock()
-        Dim image As Byte() = Nothing
-        Using device As Device = StartDevice(1000, image), form As New Form1()
+        WriteImage(1000)
+        Using device As New Device("image.bin"), form As New Form1()
             form.Show()
             CType(form.Controls("Button2"), Button).PerformClick()
             Assert.Equal("Reading Data", WaitFor(form, "Finished", 5))
