@@ -30,9 +30,12 @@ Public Class Form1
         If Rx = True Then
 
             Try
-                ReDim Preserve filedata(idx)
-                SerialPort1.Read(filedata, idx, 1)
-                idx += 1
+                ' One event can stand for several bytes, so read all that wait, up to the block's end.
+                Do
+                    ReDim Preserve filedata(idx)
+                    SerialPort1.Read(filedata, idx, 1)
+                    idx += 1
+                Loop While SerialPort1.BytesToRead > 0 AndAlso idx <= 2148
             Catch ex As Exception
 
             End Try
